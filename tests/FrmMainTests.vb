@@ -58,9 +58,10 @@ Public Class FrmMainTests
     End Function
 
     ' Runs action while a timer answers each dialog it opens: the file dialog gets fileName and
-    ' "Open", a message box "OK", its text going into messages.
+    ' "Open", a message box "OK", its text going into messages. Half a second lets Mono's file
+    ' dialog finish its thumbnails first: a click on Open while it makes them can hang it.
     Private Sub Answering(ByVal action As Action, Optional ByVal fileName As String = Nothing)
-        Using timer As New Timer With {.Interval = 100}
+        Using timer As New Timer With {.Interval = 500}
             AddHandler timer.Tick,
                 Sub()
                     Dim dialog As Form = Application.OpenForms(Application.OpenForms.Count - 1)
