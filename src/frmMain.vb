@@ -29,6 +29,8 @@ Public Class frmMain
             daImagem.SelectCommand = New OleDbCommand("SELECT * FROM images", cnImage)
             dsImagem = New DataSet("dsImagem")
             daImagem.Fill(dsImagem)
+            cnImage.Close()
+            cnImage.Dispose()
 
             Dim dtImagem As DataTable
             Dim dr As DataRow
@@ -79,6 +81,7 @@ Public Class frmMain
     Private Sub btnSalvar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSalvar.Click
 
 
+        Dim cnImage As OleDbConnection = Nothing
         Try
 
             ' In VB a Nothing string equals "", so nothing is saved until a picture has been
@@ -93,7 +96,7 @@ Public Class frmMain
                 imgStream.Read(imgData, 0, Convert.ToInt32(imgStream.Length))
                 imgStream.Close()
 
-                Dim cnImage As New OleDbConnection(cnString)
+                cnImage = New OleDbConnection(cnString)
                 cnImage.Open()
 
                 ' OleDb binds parameters by position, not by name, so the Add order must follow
@@ -119,6 +122,8 @@ Public Class frmMain
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+        Finally
+            If cnImage IsNot Nothing Then cnImage.Close()
         End Try
 
         ' Runs even when the insert failed, so the list matches the table.
@@ -129,13 +134,16 @@ Public Class frmMain
 
         Dim dtImagem As DataTable
         Dim dr As DataRow
-        ' Reads the rows cached by the last preencheCombo call, not the database.
+        ' Reads the rows cached by the last preencheCombo call, not the database; there are none
+        ' when it has never succeeded.
+        If dsImagem Is Nothing Then Exit Sub
         dtImagem = dsImagem.Tables(0)
 
         ' Image.FromFile keeps image.jpg locked while the picture is alive, so the old picture is
         ' disposed before the file is recreated.
         If Not imgRecuperar.Image Is Nothing Then
             imgRecuperar.Image.Dispose()
+            imgRecuperar.Image = Nothing
 
         End If
 
@@ -145,7 +153,7 @@ Public Class frmMain
 
             ' Column 0 holds the listed number and column 1 the picture bytes, so the images table
             ' must keep this column order.
-            If dr(0).ToString = cboImagemID.SelectedItem.ToString Then
+            If dr(0).ToString = cboImagemID.Text Then
                 Dim blob() As Byte = CType(dr(1), Byte())
 
                 fs.Write(blob, 0, blob.Length)

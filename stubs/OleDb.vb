@@ -44,17 +44,21 @@ Namespace Global.System.Data.OleDb
         End Sub
     End Class
 
+    ' Each run gets its own SQLite command, disposed after it, since SQLite keeps the file of a
+    ' closed connection open while a command of it is alive.
     Friend Class OleDbCommand
         Public ReadOnly Property Parameters As New List(Of OleDbParameter)
-        Private ReadOnly command As SqliteCommand
+        Private ReadOnly commandText As String
+        Private ReadOnly connection As OleDbConnection
 
         Public Sub New(ByVal commandText As String, ByVal connection As OleDbConnection)
-            command = New SqliteCommand(commandText, connection.Sqlite)
+            Me.commandText = commandText
+            Me.connection = connection
         End Sub
 
         ' The SQLite command with the parameters as they were added.
         Friend Function Bound() As SqliteCommand
-            command.Parameters.Clear()
+            Dim command As New SqliteCommand(commandText, connection.Sqlite)
             For Each p As OleDbParameter In Parameters
                 command.Parameters.Add(New SqliteParameter(p.ParameterName, CType(p.OleDbType, DbType)) With {.Value = p.Value})
             Next
@@ -62,11 +66,12 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Function ExecuteNonQuery() As Integer
-            Return Bound().ExecuteNonQuery()
+            Using command As SqliteCommand = Bound()
+                Return command.ExecuteNonQuery()
+            End Using
         End Function
 
         Public Sub Dispose()
-            command.Dispose()
         End Sub
     End Class
 
@@ -74,7 +79,9 @@ Namespace Global.System.Data.OleDb
         Public Property SelectCommand As OleDbCommand
 
         Public Function Fill(ByVal dataSet As DataSet) As Integer
-            Return New SqliteDataAdapter(SelectCommand.Bound()).Fill(dataSet)
+            Using command As SqliteCommand = SelectCommand.Bound()
+                Return New SqliteDataAdapter(command).Fill(dataSet)
+            End Using
         End Function
     End Class
 End Namespace

@@ -109,8 +109,9 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub StartWithoutDatabaseSaysWhyAndListsNothing()
+    Public Sub StartWithoutDatabaseSaysWhyAndListsAndLoadsNothing()
         Answering(AddressOf form.Show)
+        Click("btnRecuperarImgBD")
 
         Assert.Contains("dados/Imagens.mdb", Assert.Single(messages))
         Assert.Empty(Ids)
@@ -177,6 +178,9 @@ Public Class FrmMainTests
 
         Assert.Equal(File.ReadAllBytes(two), File.ReadAllBytes(Path.Combine(folder, "image.jpg")))
         Assert.Equal(New Size(40, 30), Shown("imgRecuperar").Size)
+        CType(form.Controls("cboImagemID"), ComboBox).Text = "9"
+        Click("btnRecuperarImgBD")
+        Assert.Null(Shown("imgRecuperar"))
     End Sub
 
     <Fact>
