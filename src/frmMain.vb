@@ -70,10 +70,10 @@ Public Class frmMain
 
         Catch ex As ArgumentException
             imgNome = " "
-            MessageBox.Show(ex.Message.ToString)
+            MessageBox.Show(ex.Message)
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString)
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
